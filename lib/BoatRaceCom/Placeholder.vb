@@ -1,0 +1,1 @@
+Public Class Placeholder : End Class

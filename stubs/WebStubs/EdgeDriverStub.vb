@@ -1,0 +1,5 @@
+' placeholder: to be written
+Module EdgeDriverStub
+    Public Sub Run(args As String())
+    End Sub
+End Module

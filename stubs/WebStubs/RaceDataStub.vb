@@ -1,0 +1,7 @@
+' placeholder: to be written
+Imports System.Net
+Module RaceDataStub
+    Public Sub Handle(ctx As HttpListenerContext)
+        Reply(ctx, 404, "not found")
+    End Sub
+End Module
