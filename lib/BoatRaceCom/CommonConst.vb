@@ -1,0 +1,12 @@
+' 以下の２つは Imports されるだけで、中のものは使われていない
+' （KaimeAddForm.7.vb: Imports BoatRaceCom.CommonConst、BoatRaceCardForm.4.vb: Imports BoatRaceCom.Boatrace）
+
+Public NotInheritable Class CommonConst
+    Private Sub New()
+    End Sub
+End Class
+
+Public NotInheritable Class Boatrace
+    Private Sub New()
+    End Sub
+End Class

@@ -1,1 +1,0 @@
-Public Class Placeholder : End Class
