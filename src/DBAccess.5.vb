@@ -519,7 +519,7 @@ Partial Module DBAccess
             DriverInit()
 
             '詳細｜基本　選手情報へアクセス
-            Const defURL As String = "https://kyoteibiyori.com/race_shusso.php?place_no="
+            Dim defURL As String = Configuration.ConfigurationManager.AppSettings("KyoteiBiyoriUrl")
             ' The race number goes through CInt to drop leading zeros, so "01" becomes "1". The
             ' other parameters go into the URL as passed.
             Dim url As String = defURL & pKaijyoNo & "&race_no=" & CInt(pRaceNo).ToString & "&hiduke=" & pKaisaibi & "&slider=4"

@@ -66,10 +66,5 @@ Partial Friend Class KaimeAddForm
     Private _Kaisaibi As String
     Private _KaijyoNo As String
     Private _RaceNo As String
-    ''' <summary>
-    ''' The $ type character makes this a String array. Like the array above, it is Nothing until it
-    ''' is assigned.
-    ''' </summary>
-    Private _OddsMoji$()
 
 End Class
