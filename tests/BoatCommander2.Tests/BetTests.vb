@@ -22,22 +22,6 @@ Public Class BetTests
         Return k
     End Function
 
-    ' 実行中に出るメッセージボックスを既定のボタン（pCancel なら取消ボタン）で閉じる
-    Private Shared Sub Answer(pAction As Action, Optional pCancel As Boolean = False)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms
-                                       If f.GetType().Name = "MessageBoxForm" AndAlso Not f.InvokeRequired Then
-                                           If pCancel Then f.CancelButton.PerformClick() Else f.AcceptButton.PerformClick()
-                                           Exit For
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            pAction()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub Tohyo_VotesLinesWithStake_LowersBalance()
         Dim li = Login("10000001")

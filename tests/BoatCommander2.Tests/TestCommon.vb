@@ -1,0 +1,53 @@
+Imports System.IO
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+
+''' <summary>What the job tests share: a fresh database, the test day loaded through the program's own GetData, and answering message boxes.</summary>
+Public Module TestCommon
+    ''' <summary>The day the stand-in's test data holds (data/racedata/20261215).</summary>
+    Public Const TEST_DAY As String = "20261215"
+
+    ''' <summary>Points DBManager at a new empty folder and creates the tables, as the start does.</summary>
+    Public Sub NewDatabase()
+        DBManager.DataBasePath = Path.Combine(Path.GetTempPath(), "bc2test" & Guid.NewGuid().ToString("N"))
+        DBManager.CheckCreateTable()
+    End Sub
+
+    ''' <summary>A new database holding TEST_DAY as the start loads it: ConfirmData, then the deadline update.</summary>
+    Public Sub LoadTestDay()
+        StubServer.EnsureStarted()
+        NewDatabase()
+        Dim g As New GetData
+        WaitTask(g.ConfirmData(TEST_DAY))
+        g.UpdateDeadLineTimeShoriStart(TEST_DAY)
+    End Sub
+
+    ''' <summary>Waits for a task while pumping the UI messages its continuations may need; rethrows its error.</summary>
+    Public Sub WaitTask(pTask As Task)
+        Do Until pTask.IsCompleted
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        pTask.GetAwaiter().GetResult()
+    End Sub
+
+    ''' <summary>Runs pAction and closes every message box it shows with its default button (or Cancel); returns the boxes' texts.</summary>
+    Public Function Answer(pAction As Action, Optional pCancel As Boolean = False) As List(Of String)
+        Dim texts As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms
+                                       If f.GetType().Name = "MessageBoxForm" AndAlso Not f.InvokeRequired Then
+                                           Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           texts.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+                                           If pCancel AndAlso f.CancelButton IsNot Nothing Then f.CancelButton.PerformClick() Else f.AcceptButton.PerformClick()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            pAction()
+        End Using
+        Return texts
+    End Function
+End Module
