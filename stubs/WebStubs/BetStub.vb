@@ -1,7 +1,8 @@
 ' Stand-in for the internet betting service (login, vote, deposit, settlement, balance) that
 ' BoatRaceCom.BoatRaceBet calls at App.config BoatRaceBetUrl (http://127.0.0.1:8811/bet/). Not the real service.
-' Accounts: <dataDir>/bet/accounts.txt, one a line "kn,an,np,tp,balance" ('#' starts a comment); read once,
-' the balances are then kept in memory. Accepted votes are appended to <dataDir>/bet/tohyo.log.
+' Accounts: <dataDir>/bet/accounts.txt, one a line "kn,an,np,tp,balance" ('#' starts a comment); read again when
+' a login names an unknown account (only new lines are added); the balances are kept in memory.
+' Accepted votes are appended to <dataDir>/bet/tohyo.log.
 ' Protocol: POST form fields to /bet/<command>; the answer is "OK\n<value>" or "NG\n<message>".
 '   login  kn, an, np, tp -> session id       zandaka sid -> balance
 '   nyukin sid, kingaku   -> balance           seisan  sid -> amount settled (balance becomes 0)
@@ -31,12 +32,13 @@ Module BetStub
     End Sub
 
     Private Function Run(command As String, f As NameValueCollection) As String
-        If _Accounts Is Nothing Then
-            _Accounts = New Dictionary(Of String, Account)
+        If _Accounts Is Nothing Then _Accounts = New Dictionary(Of String, Account)
+        If command = "login" AndAlso Not _Accounts.ContainsKey(If(f("kn"), "")) Then
+            ' 知らない加入者番号なら口座ファイルを読み直す（後から足された口座だけ加える。既知の口座の残高はそのまま）
             For Each l In File.ReadAllLines(Path.Combine(DataDir, "bet", "accounts.txt"))
                 If l.Trim() = "" OrElse l.StartsWith("#") Then Continue For
                 Dim c = l.Split(","c)
-                _Accounts(c(0)) = New Account With {.an = c(1), .np = c(2), .tp = c(3), .zandaka = CInt(c(4))}
+                If Not _Accounts.ContainsKey(c(0)) Then _Accounts(c(0)) = New Account With {.an = c(1), .np = c(2), .tp = c(3), .zandaka = CInt(c(4))}
             Next
         End If
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Threading
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 
@@ -34,7 +35,7 @@ Public Module TestCommon
     ''' <summary>Runs pAction and closes every message box it shows with its default button (or Cancel); returns the boxes' texts.</summary>
     Public Function Answer(pAction As Action, Optional pCancel As Boolean = False) As List(Of String)
         Dim texts As New List(Of String)
-        Using t As New Timer With {.Interval = 100}
+        Using t As New Windows.Forms.Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms
                                        If f.GetType().Name = "MessageBoxForm" AndAlso Not f.InvokeRequired Then
@@ -51,3 +52,29 @@ Public Module TestCommon
         Return texts
     End Function
 End Module
+
+' Mono の WindowsFormsSynchronizationContext は最初にフォームを作ったスレッドへ Post し、xunit の文脈はスレッドプールへ Post する。
+' プログラムの Await の続きをこのテストの UI スレッドへ戻す（プログラムの起動時と同じ）。
+Public NotInheritable Class UiContext
+    Inherits SynchronizationContext
+    Implements IDisposable
+    Private ReadOnly _Ctl As New Control
+    Private ReadOnly _Old As SynchronizationContext = Current
+    Private ReadOnly _OldAuto As Boolean = WindowsFormsSynchronizationContext.AutoInstall
+    Public Sub New()
+        Dim h = _Ctl.Handle
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        SetSynchronizationContext(Me)
+    End Sub
+    Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+        _Ctl.BeginInvoke(d, state)
+    End Sub
+    Public Overrides Sub Send(d As SendOrPostCallback, state As Object)
+        _Ctl.Invoke(d, state)
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SetSynchronizationContext(_Old)
+        WindowsFormsSynchronizationContext.AutoInstall = _OldAuto
+        _Ctl.Dispose()
+    End Sub
+End Class
