@@ -24,15 +24,6 @@ Public Class MainFormJobTests
         pCtl.GetType().GetMethod(pOn, NP, Nothing, {pArgs.GetType()}, Nothing).Invoke(pCtl, {pArgs})
     End Sub
 
-    ' セルの中央をクリック（グリッドはマウス位置から MouseRow / MouseCol を出す）
-    Private Shared Sub ClickCell(pGrid As C1FlexGrid, pRow As Integer, pCol As Integer)
-        Dim rc = pGrid.GetCellRect(pRow, pCol)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
-        Raise(pGrid, "OnMouseMove", e)
-        Raise(pGrid, "OnMouseDown", e)
-        Raise(pGrid, "OnMouseUp", e)
-        Raise(pGrid, "OnMouseClick", e)
-    End Sub
 
     ' セルを選んで入力し Enter で確定する
     Private Shared Sub TypeCell(pGrid As C1FlexGrid, pRow As Integer, pCol As Integer, pText As String)

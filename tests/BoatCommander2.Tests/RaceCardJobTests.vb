@@ -44,14 +44,6 @@ Public Class RaceCardJobTests
         Next
     End Sub
 
-    ' セルの中央をマウスで押したときと同じ順にイベントを起こす（移動 → 押下 → クリック → 離す）
-    Private Shared Sub ClickCell(pGrid As C1FlexGridBase, pRow As Integer, pCol As Integer)
-        Dim rc = pGrid.GetCellRect(pRow, pCol)
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
-        For Each m In {"OnMouseMove", "OnMouseDown", "OnClick", "OnMouseClick", "OnMouseUp"}
-            GetType(Control).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pGrid, {e})
-        Next
-    End Sub
 
     ' pOpen が開くモーダル画面 T を pInDialog に渡し、まだ開いていれば閉じる
     Private Shared Sub WithDialog(Of T As Form)(pOpen As Action, pInDialog As Action(Of T))

@@ -32,6 +32,15 @@ Public Module TestCommon
         pTask.GetAwaiter().GetResult()
     End Sub
 
+    ''' <summary>A left click at the centre of a grid cell, as the mouse gives it (the grid takes MouseRow / MouseCol from its position).</summary>
+    Public Sub ClickCell(pGrid As C1.Win.C1FlexGrid.C1FlexGridBase, pRow As Integer, pCol As Integer)
+        Dim rc = pGrid.GetCellRect(pRow, pCol)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+        For Each m In {"OnMouseMove", "OnMouseDown", "OnClick", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(m, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pGrid, {e})
+        Next
+    End Sub
+
     ''' <summary>Runs pAction and closes every message box it shows with its default button (or Cancel); returns the boxes' texts.</summary>
     Public Function Answer(pAction As Action, Optional pCancel As Boolean = False) As List(Of String)
         Dim texts As New List(Of String)
