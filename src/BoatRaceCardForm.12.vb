@@ -448,7 +448,7 @@ Partial Friend Class BoatRaceCardForm
 
             Else
 
-                If CStr(C1FlexGridType1OddsHyo(row, col).ToString) = "□" Then
+                If CStr(C1FlexGridType1OddsHyo(row, 7).ToString) = "□" Then
                     ' This walks upward from the clicked entry and selects each one until it meets
                     ' one already selected. For example, with entry 2 selected, clicking entry 5
                     ' selects 5, 4 and 3.

@@ -67,10 +67,10 @@ Partial Friend Class BoatRaceCardForm
                         _OddsMoji(kn) = DBAccess.GetOddsMoji(_Kaisaibi, _KaijyoNo, _RaceNo, kn)
                     Next
 
-                    ReadRaceInfo()
                     ' CalcNoryokuShisuMaxMin and SetShussoHyo run only after _ShussoHyo is
                     ' replaced, so they work on the new race's entrants.
                     _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+                    ReadRaceInfo()
                     CalcNoryokuShisuMaxMin()
                     For i As Integer = 1 To 3
                         SetShussoHyo(i)
@@ -492,9 +492,8 @@ Partial Friend Class BoatRaceCardForm
 
                         Next
 
-                        ReadRaceInfo()
-
                         _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+                        ReadRaceInfo()
                         CalcNoryokuShisuMaxMin()
                         For i As Integer = 1 To 3
                             SetShussoHyo(i)
@@ -573,9 +572,8 @@ Partial Friend Class BoatRaceCardForm
 
                         Next
 
-                        ReadRaceInfo()
-
                         _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+                        ReadRaceInfo()
                         CalcNoryokuShisuMaxMin()
                         For i As Integer = 1 To 3
                             SetShussoHyo(i)

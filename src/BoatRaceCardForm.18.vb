@@ -51,11 +51,10 @@ Partial Class BoatRaceCardForm
                                 _OddsMoji(iChakujyun) = DBAccess.GetOddsMoji(_Kaisaibi, _KaijyoNo, _RaceNo, iChakujyun)
                             Next
 
-                            ReadRaceInfo()
-
                             '出走表の取込み
 
                             _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+                            ReadRaceInfo()
                             CalcNoryokuShisuMaxMin()
 
                             For iChakujyun As Integer = 1 To 3

@@ -155,10 +155,9 @@ Partial Class BoatRaceCardForm
                 _OddsMoji(i) = DBAccess.GetOddsMoji(_Kaisaibi, _KaijyoNo, _RaceNo, i)
             Next
 
-            Call ReadRaceInfo()
-
             ' The entry table is reloaded after the fetches so it reflects the new data.
             _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+            Call ReadRaceInfo()
 
             '<5>
             '‘δˆÁ’l‚©‚çڏo‘–•\‚Ö‚Ě”½‰f

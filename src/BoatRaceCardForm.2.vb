@@ -368,9 +368,9 @@ Partial Class BoatRaceCardForm
             AddHandler Me.C1FlexGridKaimeHyo.BeforeEdit, AddressOf FlexGridCom.FlexGrid_BeforeEdit
 
             '****************************************************************************************
-            Call ReadRaceInfo()
 
             _ShussoHyo = DBAccess.GetShussoHyo(_Kaisaibi, _KaijyoNo, _RaceNo, _IndexNumberSetInfo)
+            Call ReadRaceInfo()
             ' This runs after _ShussoHyo is loaded and before the three cards are filled.
             Call CalcNoryokuShisuMaxMin()
             Call SetShussoHyo(1)

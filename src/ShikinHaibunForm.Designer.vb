@@ -28,6 +28,7 @@ Partial Class ShikinHaibunForm
         Me.RdoShikinHaibun2 = New System.Windows.Forms.RadioButton()
         Me.LblKin2Sonkin = New System.Windows.Forms.Label()
         Me.NumericUpDownKin2Sonkin = New System.Windows.Forms.NumericUpDown()
+        Me.BtnKin2Sonkin = New System.Windows.Forms.Button()
         Me.LblKin2 = New System.Windows.Forms.Label()
         Me.NumericUpDownKin2 = New System.Windows.Forms.NumericUpDown()
         Me.RdoShikinHaibun3 = New System.Windows.Forms.RadioButton()
@@ -99,6 +100,17 @@ Partial Class ShikinHaibunForm
         Me.NumericUpDownKin2Sonkin.Size = New System.Drawing.Size(120, 24)
         Me.NumericUpDownKin2Sonkin.TabIndex = 5
         '
+        'BtnKin2Sonkin
+        '
+        Me.BtnKin2Sonkin.Font = New System.Drawing.Font("游ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.BtnKin2Sonkin.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.BtnKin2Sonkin.Location = New System.Drawing.Point(326, 105)
+        Me.BtnKin2Sonkin.Text = "収支表から"
+        Me.BtnKin2Sonkin.Name = "BtnKin2Sonkin"
+        Me.BtnKin2Sonkin.Size = New System.Drawing.Size(84, 28)
+        Me.BtnKin2Sonkin.TabIndex = 13
+        Me.BtnKin2Sonkin.UseVisualStyleBackColor = True
+        '
         'LblKin2
         '
         Me.LblKin2.Font = New System.Drawing.Font("游ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
@@ -153,7 +165,7 @@ Partial Class ShikinHaibunForm
         '
         Me.BtnOK.Font = New System.Drawing.Font("游ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.BtnOK.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.BtnOK.Location = New System.Drawing.Point(184, 245)
+        Me.BtnOK.Location = New System.Drawing.Point(244, 245)
         Me.BtnOK.Text = "OK"
         Me.BtnOK.Name = "BtnOK"
         Me.BtnOK.Size = New System.Drawing.Size(80, 30)
@@ -164,7 +176,7 @@ Partial Class ShikinHaibunForm
         '
         Me.BtnCancel.Font = New System.Drawing.Font("游ゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.BtnCancel.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.BtnCancel.Location = New System.Drawing.Point(270, 245)
+        Me.BtnCancel.Location = New System.Drawing.Point(330, 245)
         Me.BtnCancel.Text = "キャンセル"
         Me.BtnCancel.Name = "BtnCancel"
         Me.BtnCancel.Size = New System.Drawing.Size(80, 30)
@@ -176,13 +188,14 @@ Partial Class ShikinHaibunForm
         Me.AcceptButton = Me.BtnOK
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.CancelButton = Me.BtnCancel
-        Me.ClientSize = New System.Drawing.Size(364, 290)
+        Me.ClientSize = New System.Drawing.Size(424, 290)
         Me.Controls.Add(Me.RdoShikinHaibun1)
         Me.Controls.Add(Me.LblKin1)
         Me.Controls.Add(Me.cboKin1)
         Me.Controls.Add(Me.RdoShikinHaibun2)
         Me.Controls.Add(Me.LblKin2Sonkin)
         Me.Controls.Add(Me.NumericUpDownKin2Sonkin)
+        Me.Controls.Add(Me.BtnKin2Sonkin)
         Me.Controls.Add(Me.LblKin2)
         Me.Controls.Add(Me.NumericUpDownKin2)
         Me.Controls.Add(Me.RdoShikinHaibun3)
@@ -211,6 +224,7 @@ Partial Class ShikinHaibunForm
     Friend WithEvents RdoShikinHaibun2 As RadioButton
     Friend WithEvents LblKin2Sonkin As Label
     Friend WithEvents NumericUpDownKin2Sonkin As NumericUpDown
+    Friend WithEvents BtnKin2Sonkin As Button
     Friend WithEvents LblKin2 As Label
     Friend WithEvents NumericUpDownKin2 As NumericUpDown
     Friend WithEvents RdoShikinHaibun3 As RadioButton

@@ -83,8 +83,27 @@ Friend Class ShikinHaibunForm
 
         Me.cboKin1.Enabled = Me.RdoShikinHaibun1.Checked
         Me.NumericUpDownKin2Sonkin.Enabled = Me.RdoShikinHaibun2.Checked
+        Me.BtnKin2Sonkin.Enabled = Me.RdoShikinHaibun2.Checked
         Me.NumericUpDownKin2.Enabled = Me.RdoShikinHaibun2.Checked
         Me.NumericUpDownKin3.Enabled = Me.RdoShikinHaibun3.Checked
+
+    End Sub
+
+    ''' <summary>
+    ''' 収支表から損金を取得（収支表をOKで閉じたときだけ、損金に入る）
+    ''' </summary>
+    Private Sub BtnKin2Sonkin_Click(sender As Object, e As EventArgs) Handles BtnKin2Sonkin.Click
+
+        Try
+            Using shushiForm As New ShushiForm(1, New ShushiStruct)
+                If shushiForm.ShowDialog(Me) = DialogResult.OK Then
+                    Me.NumericUpDownKin2Sonkin.Value = Math.Min(shushiForm.GetSonkin, Me.NumericUpDownKin2Sonkin.Maximum)
+                End If
+            End Using
+
+        Catch ex As Exception
+            ErrorModule.ExceptionProcess(ex)
+        End Try
 
     End Sub
 

@@ -224,6 +224,22 @@ Public Class RaceCardJobTests
     End Sub
 
     <Fact>
+    Public Sub AbsentBoat_AnalysisMarksItForTheRaceShown()
+        LoadDay()
+        Assert.Empty(Answer(Sub()
+                                Using frm = OpenCard("01", "01")   ' 1R は 5 号艇が欠場（展示進入 K）、2R は欠場なし
+                                    Dim g = frm.C1FlexGridKishuRitsuBubseki1
+                                    Dim absent = Function() String.Join(",", Enumerable.Range(3, g.Rows.Count - 3).Where(Function(r) CStr(g(r, 2)) = "欠場").Select(Function(r) g(r, 0) & "=" & g(r, 1)))
+                                    Dim race1 = absent()
+                                    frm.BtnNextRace.PerformClick()
+                                    Dim race2 = absent()
+                                    frm.BtnBeforeRace.PerformClick()
+                                    Assert.Equal({"1=5,2=5,3=5,4=5,5=6", "", "1=5,2=5,3=5,4=5,5=6"}, {race1, race2, absent()})
+                                End Using
+                            End Sub))
+    End Sub
+
+    <Fact>
     Public Sub KaijyoHaraimodoshiButton_ListsEveryRaceOfTheVenueWithResults()
         LoadDay()
         Dim title As String = Nothing
