@@ -34,23 +34,6 @@ Public Class MainFormJobTests
         Raise(editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ' pOpen の間に開いたダイアログ T を pUse で操作する（pUse が閉じる）
-    Private Shared Sub OnDialog(Of T As Form)(pOpen As Action, pUse As Action(Of T))
-        Dim used As Boolean = False
-        Using tm As New Timer With {.Interval = 50}
-            AddHandler tm.Tick, Sub()
-                                    Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                                    If dlg Is Nothing OrElse used Then Return
-                                    used = True
-                                    tm.Stop()
-                                    pUse(dlg)
-                                End Sub
-            tm.Start()
-            pOpen()
-        End Using
-        Assert.True(used, GetType(T).Name & " was not shown")
-    End Sub
-
     Private Shared Function Reg(pSubKey As String, pName As String) As String
         Return AppProgramAdmin.RegistryCom.GetCurrentUserRegistry(pSubKey, pName, "(none)")
     End Function
@@ -175,13 +158,12 @@ Public Class MainFormJobTests
         Next
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
-            OnDialog(Of EnvSetForm)(Sub() frm.ToolStripButtonEnvSet.PerformClick(),
-                                    Sub(d)
+            Assert.Empty(Dialog(Of EnvSetForm)(Sub(d)
                                         Assert.False(d.ChkTimeAlertSound1.Checked)
                                         d.ChkTimeAlertSound1.CheckState = CheckState.Checked
                                         d.ChkOriginalTenji.CheckState = CheckState.Checked
                                         d.BtnOK.PerformClick()
-                                    End Sub)
+                                    End Sub, Sub() frm.ToolStripButtonEnvSet.PerformClick()))
         End Using
         Assert.Equal({"1", "0", "1"}, {"TimeAlertSound1", "TimeAlertSound2", "OriginalTenji"}.Select(Function(n) Reg(AppProgramAdmin.REG_ENV_SUBKEY, n)))
         SetReg(AppProgramAdmin.REG_ENV_SUBKEY, "TimeAlertSound1", "0")
@@ -195,8 +177,7 @@ Public Class MainFormJobTests
         SetReg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Dsp", "1")
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
-            OnDialog(Of LoginSetForm)(Sub() frm.ToolStripButtonLoginSet.PerformClick(),
-                                      Sub(d)
+            Assert.Empty(Dialog(Of LoginSetForm)(Sub(d)
                                           Assert.True(d.GroupBox1.Enabled)
                                           d.RdoLoginInfo2.Checked = True
                                           Assert.Equal({False, True, False}, {d.GroupBox1.Enabled, d.GroupBox2.Enabled, d.GroupBox3.Enabled})
@@ -208,7 +189,7 @@ Public Class MainFormJobTests
                                           d.RdoDsp2.Checked = True
                                           Assert.Equal("*"c, d.TxtTohyoPassword3.PasswordChar)
                                           d.BtnSetei.PerformClick()
-                                      End Sub)
+                                      End Sub, Sub() frm.ToolStripButtonLoginSet.PerformClick()))
         End Using
         Assert.Equal({"2", "2", "予備"}, {Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "LoginInfo"), Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Dsp"), Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Biko2")})
         ' 入金・精算・投票が使う既定インスタンスの GetLoginInfo は使用中のプロファイル２を返す
@@ -226,12 +207,11 @@ Public Class MainFormJobTests
         SetReg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds6AdjustmentPercentage", "100")
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
-            OnDialog(Of OddsAdjustmentForm)(Sub() frm.ToolStripButtonOddsAdjustmentPercentage.PerformClick(),
-                                            Sub(d)
+            Assert.Empty(Dialog(Of OddsAdjustmentForm)(Sub(d)
                                                 Assert.Equal(100D, d.NumericUpDownOdds6AdjustmentPercentage.Value)
                                                 d.NumericUpDownOdds6AdjustmentPercentage.Value = 85D
                                                 d.BtnOK.PerformClick()
-                                            End Sub)
+                                            End Sub, Sub() frm.ToolStripButtonOddsAdjustmentPercentage.PerformClick()))
         End Using
         Assert.Equal("85", Reg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds6AdjustmentPercentage"))
         SetReg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds6AdjustmentPercentage", "100")
@@ -243,12 +223,11 @@ Public Class MainFormJobTests
         SetReg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds3AdjustmentPercentage", "100")
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
-            OnDialog(Of OddsAdjustmentForm)(Sub() frm.ToolStripButtonOddsAdjustmentPercentage.PerformClick(),
-                                            Sub(d)
+            Assert.Empty(Dialog(Of OddsAdjustmentForm)(Sub(d)
                                                 d.NumericUpDownOdds3AdjustmentPercentage.Value = 70D
                                                 d.BtnCancel.PerformClick()
                                                 Assert.Equal(DialogResult.No, d.DialogResult)
-                                            End Sub)
+                                            End Sub, Sub() frm.ToolStripButtonOddsAdjustmentPercentage.PerformClick()))
         End Using
         Assert.Equal("100", Reg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds3AdjustmentPercentage"))
     End Sub
@@ -336,12 +315,11 @@ Public Class MainFormJobTests
                        card.Show()
                        Dim g = card.C1FlexGridRaceCard3
                        Dim before = CDec(g(3, COL_ORIGINAL_SHISU2))
-                       OnDialog(Of OriginalIndexNumberSetForm)(Sub() card.BtnIndex2Set.PerformClick(),
-                                                               Sub(d)
+                       Assert.Empty(Dialog(Of OriginalIndexNumberSetForm)(Sub(d)
                                                                    Assert.Equal("独自指数2設定", d.Text)
                                                                    TypeCell(d.C1FlexGridTeibanPoint, 2, 1, "12.5")
                                                                    d.BtnOK.PerformClick()
-                                                               End Sub)
+                                                               End Sub, Sub() card.BtnIndex2Set.PerformClick()))
                        Assert.Equal("12.5", Reg("OriginalIndexNumberSet\Index2", "Teiban1Point"))
                        Assert.Equal((before + 12.5D).ToString("0.0"), g(3, COL_ORIGINAL_SHISU2))
                    End Using
@@ -363,13 +341,12 @@ Public Class MainFormJobTests
                        Dim g = card.C1FlexGridRaceCard1
                        ' １号艇 4001 の今節（1,2 / 3,1）：(10+8+6+10)/4
                        Assert.Equal("8.5", g(3, COL_THIS_SERIESE_TOKUTENRITSU))
-                       OnDialog(Of SeriesTokutenRitsuSet)(Sub() card.BtnSeriesTokutenRitsu.PerformClick(),
-                                                          Sub(d)
+                       Assert.Empty(Dialog(Of SeriesTokutenRitsuSet)(Sub(d)
                                                               d.NumericUpDownOriginalTokuten1.Value = 20D
                                                               d.ChkOriginalTokuten3.CheckState = CheckState.Unchecked
                                                               Assert.False(d.NumericUpDownOriginalTokuten3.Enabled)
                                                               d.BtnOK.PerformClick()
-                                                          End Sub)
+                                                          End Sub, Sub() card.BtnSeriesTokutenRitsu.PerformClick()))
                        ' (20+8+20)/3：３着は得点にも出走数にも入らない
                        Assert.Equal("16.0", g(3, COL_THIS_SERIESE_TOKUTENRITSU))
                    End Using

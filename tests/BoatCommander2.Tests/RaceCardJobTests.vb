@@ -44,31 +44,6 @@ Public Class RaceCardJobTests
         Next
     End Sub
 
-
-    ' pOpen が開くモーダル画面 T を pInDialog に渡し、まだ開いていれば閉じる
-    Private Shared Sub WithDialog(Of T As Form)(pOpen As Action, pInDialog As Action(Of T))
-        Dim found As Boolean = False
-        Dim err As Exception = Nothing
-        Using tm As New Timer With {.Interval = 100}
-            AddHandler tm.Tick, Sub()
-                                    Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                    If f Is Nothing Then Return
-                                    tm.Stop()
-                                    found = True
-                                    Try
-                                        pInDialog(f)
-                                    Catch ex As Exception
-                                        err = ex
-                                    End Try
-                                    If f.Visible Then f.Close()
-                                End Sub
-            tm.Start()
-            pOpen()
-        End Using
-        If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
-        Assert.True(found, GetType(T).Name & " did not open")
-    End Sub
-
     Private Shared Function Col(pGrid As C1FlexGridBase, pCol As Integer, pFrom As Integer, pTo As Integer) As String()
         Return Enumerable.Range(pFrom, pTo - pFrom + 1).Select(Function(r) CStr(pGrid(r, pCol))).ToArray()
     End Function
@@ -185,13 +160,12 @@ Public Class RaceCardJobTests
         Assert.Empty(Answer(Sub()
                                 Using frm = OpenCard("01", "02")
                                     ' 2 号艇 4001 山田 太郎：同じ日の 1R に出ている
-                                    WithDialog(Of ShussoRirekiForm)(Sub() ClickCell(frm.C1FlexGridRaceCard1, 4, 4),
-                                                                    Sub(d)
+                                    Assert.Empty(Dialog(Of ShussoRirekiForm)(Sub(d)
                                                                         title = d.Text
                                                                         For r = 1 To d.C1FlexGridShussoHyo.Rows.Count - 1
                                                                             rows.Add(Enumerable.Range(1, 10).Select(Function(c) CStr(d.C1FlexGridShussoHyo(r, c))).ToArray())
                                                                         Next
-                                                                    End Sub)
+                                                                    End Sub, Sub() ClickCell(frm.C1FlexGridRaceCard1, 4, 4)))
                                 End Using
                             End Sub))
         Assert.Equal("出走履歴（4001:山田　太郎)", title)
@@ -211,11 +185,10 @@ Public Class RaceCardJobTests
                                     Assert.Equal("2026年12月15日 桐生 01R", frm.Text)
                                     Assert.Equal("4001", frm.C1FlexGridRaceCard1(3, 4))
                                     ' レース選択：住之江（12）1R は 2 段目の 4 場目、1 行目
-                                    WithDialog(Of SelectRaceForm)(Sub() frm.BtnRaceSelect.PerformClick(),
-                                                                  Sub(d)
+                                    Assert.Empty(Dialog(Of SelectRaceForm)(Sub(d)
                                                                       Assert.Equal("01R", d.C1FlexGridRaceInfo(14, 9))
                                                                       ClickCell(d.C1FlexGridRaceInfo, 14, 9)
-                                                                  End Sub)
+                                                                  End Sub, Sub() frm.BtnRaceSelect.PerformClick()))
                                     Assert.Equal("2026年12月15日 住之江 01R", frm.Text)
                                     Assert.Equal("住之江 12#", frm.C1FlexGridRaceInfo1(0, 0))
                                     Assert.Equal("4101", frm.C1FlexGridRaceCard1(3, 4))
@@ -246,13 +219,12 @@ Public Class RaceCardJobTests
         Dim rows As New List(Of String())
         Assert.Empty(Answer(Sub()
                                 Using frm = OpenCard("01", "02")
-                                    WithDialog(Of KaijyoHaraimodoshiIchiran)(Sub() frm.BtnKaijyoHaraimodoshi.PerformClick(),
-                                                                             Sub(d)
+                                    Assert.Empty(Dialog(Of KaijyoHaraimodoshiIchiran)(Sub(d)
                                                                                  title = d.Text
                                                                                  For r = 1 To d.C1FlexGridProgram.Rows.Count - 1
                                                                                      rows.Add(Enumerable.Range(0, 14).Select(Function(c) CStr(d.C1FlexGridProgram(r, c))).ToArray())
                                                                                  Next
-                                                                             End Sub)
+                                                                             End Sub, Sub() frm.BtnKaijyoHaraimodoshi.PerformClick()))
                                 End Using
                             End Sub))
         Assert.Equal("2026年12月15日 桐生の結果一覧", title)

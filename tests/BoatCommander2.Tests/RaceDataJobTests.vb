@@ -10,20 +10,6 @@ Imports Xunit
 ''' </summary>
 Public Class RaceDataJobTests
 
-    ' ShowDialog で開かれる T を見つけたら pAnswer で値を入れて OK を押す（一度だけ）
-    Private Shared Function AnswerDialog(Of T As Form)(pAnswer As Action(Of T)) As IDisposable
-        Dim tm As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault()
-                                If f IsNot Nothing AndAlso f.Visible Then
-                                    tm.Stop()
-                                    pAnswer(f)
-                                End If
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
     ' 非同期のハンドラーが終わるまで UI メッセージを回す
     Private Shared Sub Pump(pDone As Func(Of Boolean))
         Dim limit = Now.AddSeconds(60)
@@ -68,17 +54,18 @@ Public Class RaceDataJobTests
         Using New UiContext
             StubServer.EnsureStarted()
             NewDatabase()
-            Using frm As New MainForm("20261214"), dlg = AnswerDialog(Of SelectKaisaibiForm)(Sub(f)
-                                                                                                 f.oKaisaiDate.Value = New Date(2026, 12, 15)
-                                                                                                 f.BtnOK.PerformClick()
-                                                                                             End Sub)
+            Using frm As New MainForm("20261214")
                 frm.Show()
                 Dim g = frm.C1FlexGridProgram
                 Assert.Equal(2, g.Rows.Count)
-                Assert.Empty(Answer(Sub()
-                                        frm.BtnKaisaibi.PerformClick()
-                                        Pump(Function() g.Rows.Count = 7)
-                                    End Sub))
+                Assert.Empty(Dialog(Of SelectKaisaibiForm)(Sub(f)
+                                                               f.oKaisaiDate.Value = New Date(2026, 12, 15)
+                                                               f.BtnOK.PerformClick()
+                                                           End Sub,
+                                                           Sub()
+                                                               frm.BtnKaisaibi.PerformClick()
+                                                               Pump(Function() g.Rows.Count = 7)
+                                                           End Sub))
                 Assert.Equal("2026年12月15日", frm.BtnKaisaibi.Text)
                 Assert.Equal({"01:桐生(一般:３日目)", "12:住之江(G2:最終日)"}, frm.tvwKaijyo.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
                 ' 日を変えても締切は番組表のまま（更新しない）
@@ -137,16 +124,17 @@ Public Class RaceDataJobTests
             Using New UiContext
                 StubServer.EnsureStarted()
                 NewDatabase()
-                Using frm As New MainForm(TEST_DAY), dlg = AnswerDialog(Of SelectPeriodForm)(Sub(f)
-                                                                                                f.DateTimePickerFrom.Value = New Date(2026, 12, 14)
-                                                                                                f.DateTimePickerTo.Value = New Date(2026, 12, 15)
-                                                                                                f.BtnOK.PerformClick()
-                                                                                            End Sub)
+                Using frm As New MainForm(TEST_DAY)
                     frm.Show()
-                    Assert.Equal({"取込処理が終了しました"}, Answer(Sub()
-                                                                 frm.ToolStripButtonKakoDaraTorikomi.PerformClick()
-                                                                 Pump(Function() Race("kakuteiFlg", "01", "01") = "1")
-                                                             End Sub))
+                    Assert.Equal({"取込処理が終了しました"}, Dialog(Of SelectPeriodForm)(Sub(f)
+                                                                                      f.DateTimePickerFrom.Value = New Date(2026, 12, 14)
+                                                                                      f.DateTimePickerTo.Value = New Date(2026, 12, 15)
+                                                                                      f.BtnOK.PerformClick()
+                                                                                  End Sub,
+                                                                                  Sub()
+                                                                                      frm.ToolStripButtonKakoDaraTorikomi.PerformClick()
+                                                                                      Pump(Function() Race("kakuteiFlg", "01", "01") = "1")
+                                                                                  End Sub))
                 End Using
             End Using
             Assert.Equal({"20261214", "20261215"}, {reg.GetCurrentUserRegistry(AppProgramAdmin.REG_PERIOD_SUBKEY, "From", ""), reg.GetCurrentUserRegistry(AppProgramAdmin.REG_PERIOD_SUBKEY, "To", "")})
@@ -167,18 +155,19 @@ Public Class RaceDataJobTests
             WaitTask(New GetData().GetSaishin(0, TEST_DAY, "01", "01"))
             Sql("INSERT INTO Kaime (kaisaibi,kaijyoNo,raceNo) VALUES (@p0,'01','01')", TEST_DAY)
             Dim files = 0
-            Using frm As New MainForm(TEST_DAY), dlg = AnswerDialog(Of DataBaseMaintenanceForm)(Sub(f)
-                                                                                                    files = f.lstvwDB.Items.Count
-                                                                                                    f.BtnInitDB.PerformClick()
-                                                                                                End Sub)
+            Using frm As New MainForm(TEST_DAY)
                 frm.Show()
                 Dim g = frm.C1FlexGridProgram
                 Assert.Equal("1-2/1-3", CStr(g(4, 7)).Replace(vbCr, "/"))
                 Assert.Equal({"全てのデータが削除されますが、よろしいですか？", "初期化が完了しました"},
-                             Answer(Sub()
-                                        frm.ToolStripButtonDataBaseMaintenance.PerformClick()
-                                        Pump(Function() g.Rows.Count = 7)
-                                    End Sub))
+                             Dialog(Of DataBaseMaintenanceForm)(Sub(f)
+                                                                    files = f.lstvwDB.Items.Count
+                                                                    f.BtnInitDB.PerformClick()
+                                                                End Sub,
+                                                                Sub()
+                                                                    frm.ToolStripButtonDataBaseMaintenance.PerformClick()
+                                                                    Pump(Function() g.Rows.Count = 7)
+                                                                End Sub))
                 Assert.Equal(1, files)
                 Assert.Equal("桐生|1R|15時12分|||||||", ListRow(g, 4))
                 Assert.Equal("桐生|3R|16時10分|||||||", ListRow(g, 6))

@@ -60,6 +60,32 @@ Public Module TestCommon
         End Using
         Return texts
     End Function
+
+    ''' <summary>Answers each form T that opens during pAction with pAnswer, closes it if it is still open, and returns the message boxes' texts (see Answer).
+    ''' A failure in pAnswer is thrown after pAction; so is a T that never opened.</summary>
+    Public Function Dialog(Of T As Form)(pAnswer As Action(Of T), pAction As Action) As List(Of String)
+        Dim done As New HashSet(Of Form)
+        Dim err As Exception = Nothing
+        Dim texts As List(Of String)
+        Using tm As New Windows.Forms.Timer With {.Interval = 100}
+            AddHandler tm.Tick, Sub()
+                                    Dim found As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso Not done.Contains(f))
+                                    If found Is Nothing Then Return
+                                    done.Add(found)
+                                    Try
+                                        pAnswer(found)
+                                    Catch ex As Exception
+                                        err = ex
+                                    End Try
+                                    If found.Visible Then found.Close()
+                                End Sub
+            tm.Start()
+            texts = Answer(pAction)
+        End Using
+        If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+        Xunit.Assert.True(done.Count > 0, GetType(T).Name & " did not open")
+        Return texts
+    End Function
 End Module
 
 ' Mono の WindowsFormsSynchronizationContext は最初にフォームを作ったスレッドへ Post し、xunit の文脈はスレッドプールへ Post する。
