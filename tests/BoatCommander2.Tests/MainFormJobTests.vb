@@ -42,10 +42,6 @@ Public Class MainFormJobTests
         AppProgramAdmin.RegistryCom.SaveCurrentUserRegistry(pSubKey, pName, pValue)
     End Sub
 
-    Private Shared Function Cells(pGrid As C1FlexGrid, pRow As Integer, ParamArray pCols() As Integer) As String()
-        Return pCols.Select(Function(c) CStr(pGrid(pRow, c))).ToArray()
-    End Function
-
     <Fact>
     Public Sub J3_RaceList_ByDeadline_WithGradeEntryResultsRefundsClasses()
         LoadDayWithResults()

@@ -48,10 +48,6 @@ Public Class RaceCardJobTests
         Return Enumerable.Range(pFrom, pTo - pFrom + 1).Select(Function(r) CStr(pGrid(r, pCol))).ToArray()
     End Function
 
-    Private Shared Function Cells(pGrid As C1FlexGridBase, pRow As Integer, ParamArray pCols() As Integer) As String()
-        Return pCols.Select(Function(c) CStr(pGrid(pRow, c))).ToArray()
-    End Function
-
     <Fact>
     Public Sub Card_Open_ShowsHeaderEntriesPredictionOddsBetsPayoutsAndAnalysis()
         LoadDay()

@@ -32,6 +32,11 @@ Public Module TestCommon
         pTask.GetAwaiter().GetResult()
     End Sub
 
+    ''' <summary>The texts of one grid row's cells, in the columns given.</summary>
+    Public Function Cells(pGrid As C1.Win.C1FlexGrid.C1FlexGridBase, pRow As Integer, ParamArray pCols() As Integer) As String()
+        Return pCols.Select(Function(c) CStr(pGrid(pRow, c))).ToArray()
+    End Function
+
     ''' <summary>A left click at the centre of a grid cell, as the mouse gives it (the grid takes MouseRow / MouseCol from its position).</summary>
     Public Sub ClickCell(pGrid As C1.Win.C1FlexGrid.C1FlexGridBase, pRow As Integer, pCol As Integer)
         Dim rc = pGrid.GetCellRect(pRow, pCol)
