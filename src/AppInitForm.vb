@@ -133,6 +133,7 @@ Friend Class AppInitForm
         regkey = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", RegistryKeyPermissionCheck.ReadWriteSubTree)
         regkey.SetValue(My.Application.Info.AssemblyName & ".exe", "11001", RegistryValueKind.DWord)
         regkey.SetValue(My.Application.Info.AssemblyName & ".vshost.exe", "11001", RegistryValueKind.DWord)
+        regkey.Close()
         '---------------------------------------------------------------------------------------------
         ' 最優先画面のサイズチェック
         '---------------------------------------------------------------------------------------------
