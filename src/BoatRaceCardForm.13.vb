@@ -98,6 +98,7 @@ Partial Class BoatRaceCardForm
                 ElseIf e.Col = _COL_TENJI_SNINNYUUBETSU_3RENRITSU Then
                     e.Graphics.DrawLine(pn, bnd.Left, bnd.Top + topMargin, bnd.Left + ((50 * _ShussoHyo(e.Row - 2).kibetsuSttApproach3RenRitsu / 100)), bnd.Top + topMargin)
                 End If
+                pn.Dispose()
 
                 '下罫線の消去．
                 e.DrawCell(C1.Win.C1FlexGrid.DrawCellFlags.Border)
@@ -129,6 +130,7 @@ Partial Class BoatRaceCardForm
                     ' 60, width 100 and a value of 55, the bar is 100 * 15 / 20 = 75 pixels.
                     e.Graphics.DrawLine(pn, bnd.Left, bnd.Top + topMargin, bnd.Left + CInt(_WidthNoryokuShisu * (noryoku_shisu - _NoryokuShisuMin) / (_NoryokuShisuMax - _NoryokuShisuMin)), bnd.Top + topMargin)
                 End If
+                pn.Dispose()
 
                 '下罫線の消去．
                 e.DrawCell(C1.Win.C1FlexGrid.DrawCellFlags.Border)
