@@ -248,6 +248,8 @@ Partial Friend Class BoatRaceCardForm
 
             End If
 
+        Catch ex As System.Exception
+            Call ExceptionProcess(ex)
         Finally
             ' The add dialog is created outside Try, so it is disposed here rather than by Using.
             ' That also drops the clear-button handler attached to it.
