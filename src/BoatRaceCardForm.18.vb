@@ -651,7 +651,7 @@ Partial Class BoatRaceCardForm
                 SetShussoHyo(iChakujyun)
             Next
         Else
-            If iCol = _COL_TOROKUBANGO Then
+            If iCol = _COL_TOROKUBANGO AndAlso iRow > 2 Then
                 ' Data row r shows entry r-2, so a click on row 3 opens the history of entry 1.
                 Using setDialog As New ShussoRirekiForm(_Kaisaibi, _RaceNo, _ShussoHyo(iRow - 2).torokuBango, _ShussoHyo(iRow - 2).senshuMei)
 
