@@ -219,9 +219,9 @@ Partial Friend Class BoatRaceCardForm
                 End Using
             End Using
 
-            ' n stays 0 when cp2Rkaime1 is empty, so the following exacta entries begin at row 1,
-            ' not row 3.
-            n = 0
+            ' n starts at 2 so that, when cp2Rkaime1 is empty, the following exacta entries begin
+            ' at row 3.
+            n = 2
             ' Builds the five-mark rating: cpRate filled stars followed by 5 minus cpRate empty
             ' stars, so 3 gives "★★★☆☆". New String with a negative count throws, so a cpRate
             ' above 5 or below 0 ends in the Catch before any prediction row is drawn.
@@ -307,7 +307,8 @@ Partial Friend Class BoatRaceCardForm
             End If
             ' n goes back to 3 because the trifecta columns 2 to 4 share their rows with the
             ' exacta columns 0 and 1 and start again at the top row. If cp3Rkaime1 is empty, n is
-            ' not reset and the later trifecta entries continue below the last exacta row.
+            ' reset to 2 so the later trifecta entries still begin at row 3.
+            n = 2
             If Trim(_CpInfo.cp3Rkaime1) <> "" Then
                 n = 3
                 ' A trifecta entry uses characters 1, 3 and 5. Only character 2 is checked for
