@@ -505,8 +505,8 @@ Partial Module DBAccess
                         Next
                     Next
                     ' 確定時、払戻情報を設定する
-                    If wkakuteiFlg = "1" Then
-                        If wNirenpukuFuseiritsuFlg = "1" And wNirenpukuHatsubai = "1" Then
+                    If wkakuteiFlg = "1" And wNirenpukuHatsubai = "1" Then
+                        If wNirenpukuFuseiritsuFlg = "1" Then
                             For wIdx As Integer = 1 To UBound(wNirenpukuOddsInfo)
                                 With wNirenpukuOddsInfo(wIdx)
                                     .haraimodoshiUnit = 100
@@ -599,8 +599,8 @@ Partial Module DBAccess
                         Next
                     Next
                     ' 確定時、払戻情報を設定する
-                    If wkakuteiFlg = "1" Then
-                        If wKakurenpukuFuseiritsuFlg = "1" And wKakurenpukuHatsubai = "1" Then
+                    If wkakuteiFlg = "1" And wKakurenpukuHatsubai = "1" Then
+                        If wKakurenpukuFuseiritsuFlg = "1" Then
                             For wIdx As Integer = 1 To UBound(wKakurenpukuOddsInfo)
                                 With wKakurenpukuOddsInfo(wIdx)
                                     .haraimodoshiUnit = 100
