@@ -418,7 +418,7 @@ Partial Module DBAccess
                 Next k
 
                 '結果があった場合、その前のページ
-                If nichime <= 6 AndAlso IsNumeric(thisShussoHyo(i).hayami) Then
+                If nichime <= 7 AndAlso IsNumeric(thisShussoHyo(i).hayami) Then
                     ' Today's first result is added only when hayami is a race number earlier than
                     ' the requested race. For example, hayami "3" with race "8" counts
                     ' seiseki(nichime, 1). Today's second slot is never counted.

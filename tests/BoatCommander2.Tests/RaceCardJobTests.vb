@@ -149,6 +149,23 @@ Public Class RaceCardJobTests
     End Sub
 
     <Fact>
+    Public Sub SeriesRate_LastDayOfASevenDayMeet_CountsTodaysEarlierRace()
+        LoadDay()
+        Using cn = DBManager.GetConnectDB(), cmd = cn.CreateCommand()
+            ' 7 日目とし、2R の 2 号艇 4001 の今日の 1 走目（1R）を 6 着にする
+            cmd.CommandText = "UPDATE KaisaiInfo SET nichime='7' WHERE kaisaibi=@d AND kaijyoNo='01';" &
+                              "UPDATE ShussoHyo SET konsetsu71='6' WHERE kaisaibi=@d AND kaijyoNo='01' AND raceNo='02' AND torokuBango='4001'"
+            cmd.Parameters.AddWithValue("@d", TEST_DAY)
+            cmd.ExecuteNonQuery()
+        End Using
+        Assert.Empty(Answer(Sub()
+                                Using frm = OpenCard("01", "02")
+                                    Assert.Equal("40.0", frm.C1FlexGridRaceCard1(4, 53))   ' 今節 1 着率：1・2 日目の 1,2,3,1 着と今日の 6 着で 5 走 2 勝
+                                End Using
+                            End Sub))
+    End Sub
+
+    <Fact>
     Public Sub TorokuBangoClick_ShowsRacersEarlierStarts()
         LoadDay()
         Dim title As String = Nothing
