@@ -424,10 +424,11 @@ Partial Module DBAccess
                 _Driver = New OpenQA.Selenium.Edge.EdgeDriver(_Service, Options)
                 ' Each Until call below waits at most 5 seconds before timing out.
                 _DriverWait = New OpenQA.Selenium.Support.UI.WebDriverWait(_Driver, New TimeSpan(0, 0, 5))
+                _ErrTryCount = 0
             Else
                 If Not _Driver.Url = "" Then
                 End If
-                ' The retry counter resets only on a call that finds a driver already present.
+                ' The retry counter resets on success, after the final failure, and on a call that finds a driver already present.
                 _ErrTryCount = 0
             End If
 
@@ -448,6 +449,7 @@ Partial Module DBAccess
             If _ErrTryCount <= 3 Then
                 DriverInit()
             Else
+                _ErrTryCount = 0
                 Throw
             End If
         End Try
