@@ -126,6 +126,7 @@ Module FlexGridCom
                 e.Graphics.DrawLine(_Pen, _Bounds.Left + _MarginUp, _Bounds.Bottom - _MarginDn, _Bounds.Right - _MarginDn, _Bounds.Bottom - _MarginDn)
                 e.Graphics.DrawLine(_Pen, _Bounds.Left + _MarginUp, _Bounds.Top + _MarginUp, _Bounds.Left + _MarginUp, _Bounds.Bottom - _MarginDn)
                 e.Graphics.DrawLine(_Pen, _Bounds.Right - _MarginDn, _Bounds.Top + _MarginUp, _Bounds.Right - _MarginDn, _Bounds.Bottom - _MarginDn)
+                _Pen.Dispose()
             ElseIf _StyleInfo.Name.Equals("Big.NormalBtn") OrElse _StyleInfo.Name.Equals("Big.FocusBtn") Then
                 e.DrawCell(DrawCellFlags.All)
                 Dim _Bounds As Rectangle = e.Bounds
@@ -141,6 +142,7 @@ Module FlexGridCom
                 e.Graphics.DrawLine(_Pen, _Bounds.Left + _MarginUp, _Bounds.Bottom - _MarginDn, _Bounds.Right - _MarginDn, _Bounds.Bottom - _MarginDn)
                 e.Graphics.DrawLine(_Pen, _Bounds.Left + _MarginUp, _Bounds.Top + _MarginUp, _Bounds.Left + _MarginUp, _Bounds.Bottom - _MarginDn)
                 e.Graphics.DrawLine(_Pen, _Bounds.Right - _MarginDn, _Bounds.Top + _MarginUp, _Bounds.Right - _MarginDn, _Bounds.Bottom - _MarginDn)
+                _Pen.Dispose()
             End If
         End If
     End Sub
@@ -276,7 +278,7 @@ Module FlexGridCom
                     .Font = New Font(FONT_FAMILY, FONT_SIZE, FONT_STYLE)
                 End With
             Next
-            For _idx As Integer = 0 To UBound(CELL_STYLE_COLOR, 1)
+            For _idx As Integer = 1 To UBound(CELL_STYLE_COLOR, 1)
                 Dim _CellStyleList = pC1FlexGrid.Styles.Add("Output.Right." & CELL_STYLE_COLOR(_idx, 0) & "." & CELL_STYLE_COLOR(_idx, 1))
                 With _CellStyleList
                     .DataType = GetType(System.String)
