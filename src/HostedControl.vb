@@ -15,6 +15,8 @@ Class HostedControl
     Private FONT_FAMILY As String = "游ゴシック"
     Private FONT_SIZE As Single = 9F
     Private FONT_STYLE As FontStyle = FontStyle.Regular
+    Private _font As Font
+    Private _boldFont As Font
 
     Friend Sub New(flex As C1FlexGrid, hosted As Control, row As Integer, col As Integer)
         _flex = flex
@@ -44,7 +46,8 @@ Class HostedControl
         rc.Height = rc.Height - 1
         rc.Width = rc.Width - 1
 
-        _ctl.Font = New Font(FONT_FAMILY, FONT_SIZE, FONT_STYLE)
+        If _font Is Nothing Then _font = New Font(FONT_FAMILY, FONT_SIZE, FONT_STYLE)
+        _ctl.Font = _font
 
         _ctl.Bounds = rc
         _ctl.Padding = New Padding(5, 0, 0, 0)
@@ -74,7 +77,8 @@ Class HostedControl
         rc.Height = rc.Height - 1
         rc.Width = rc.Width - 1
 
-        _ctl.Font = New Font("游ゴシック", 9, FontStyle.Bold)
+        If _boldFont Is Nothing Then _boldFont = New Font("游ゴシック", 9, FontStyle.Bold)
+        _ctl.Font = _boldFont
         _ctl.Bounds = rc
         _ctl.Padding = New Padding(5, 0, 0, 0)
         _ctl.BackColor = SystemColors.Control
