@@ -155,7 +155,8 @@ Partial Friend Class KaimeAddForm
                                     ' the three boats distinct.
                                     If ksu <> i AndAlso _
                                        ksu <> j AndAlso _
-                                       famu3(ksu) = "1" Then
+                                       famu3(ksu) = "1" AndAlso _
+                                       Not TrioExists(i, j, ksu, ki) Then
 
                                         ' kc and ki always move together. kc is the count tested
                                         ' after the loops, and ki is the slot written.
@@ -194,9 +195,9 @@ Partial Friend Class KaimeAddForm
                                         ' entry passed to the odds lookup.
                                         _Addkaime(ki).kachishiki = 7
                                         _Addkaime(ki).kachishikiMoji = AppProgramAdmin.BoatRaceInfo.GetKachishikiMoji(_Addkaime(ki).kachishiki)
-                                        ' Nothing filters repeats, so a set is appended once for
-                                        ' each way the rows produce it. First row {1}, second
-                                        ' {2,3}, third {2,3,4} gives 1=2=3, 1=2=4, 1=2=3, 1=3=4.
+                                        ' A set already added is skipped above, so each set is
+                                        ' appended once. First row {1}, second
+                                        ' {2,3}, third {2,3,4} gives 1=2=3, 1=2=4, 1=3=4.
                                         _Addkaime(ki).kaime = val
                                         _Addkaime(ki).choseimaeKonyuOdds = DBAccess.GetOddsValue(_Addkaime(ki).kachishiki, _Addkaime(ki).kaime, _OddsMoji(_Addkaime(ki).kachishiki))
 
@@ -326,11 +327,12 @@ Partial Friend Class KaimeAddForm
                                 ' First {1} and second {2,3,4} yields 1=2=3, 1=2=4, 1=3=4.
                                 For k1 = j + 1 To AppProgramAdmin.BoatRaceInfo.GetMaxKyosoSu
                                     ' A boat ticked in both rows is skipped as a pair member when
-                                    ' it is the first-row pick. A trio can still repeat: first
-                                    ' {1,2} and second {1,2,3} gives 1=2=3 from i=1 with pair 2,3
-                                    ' and again from i=2 with pair 1,3.
+                                    ' it is the first-row pick. A trio already added is skipped:
+                                    ' first {1,2} and second {1,2,3} gives 1=2=3 from i=1 with
+                                    ' pair 2,3, and not again from i=2 with pair 1,3.
                                     If k1 <> i AndAlso _
-                                       famu2(k1) = "1" Then
+                                       famu2(k1) = "1" AndAlso _
+                                       Not TrioExists(i, j, k1, ki) Then
 
                                         kc = kc + 1
                                         ki = ki + 1
@@ -388,6 +390,17 @@ Partial Friend Class KaimeAddForm
         Catch ex As Exception
             ExceptionProcess(ex)
         End Try
+    End Function
+
+    '   追加済み買目判定
+    Private Function TrioExists(ByVal a As Integer, ByVal b As Integer, ByVal c As Integer, ByVal count As Integer) As Boolean
+        Dim t() As Integer = {a, b, c}
+        System.Array.Sort(t)
+        Dim s As String = CStr(t(0)) & "=" & CStr(t(1)) & "=" & CStr(t(2))
+        For n As Integer = 1 To count
+            If _Addkaime(n).kaime = s Then Return True
+        Next
+        Return False
     End Function
 
 #End Region
