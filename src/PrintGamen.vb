@@ -25,9 +25,12 @@ Public Class PrintGamen
         Dim pd As PrintDocument = New PrintDocument
         AddHandler pd.PrintPage, New PrintPageEventHandler(AddressOf PrintDocument1_PrintPage)
         pd.DefaultPageSettings.Landscape = True
-        pd.Print()
-
-        memoryImage.Dispose()
+        Try
+            pd.Print()
+        Finally
+            memoryImage.Dispose()
+            pd.Dispose()
+        End Try
     End Sub
 
     Private Function CaptureControl(ByVal ctrl As Control) As Bitmap
