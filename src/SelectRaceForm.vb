@@ -25,7 +25,7 @@ Friend Class SelectRaceForm
         Dim denwaShimekiriDateTime As Date
     End Structure
 
-    Private _RaceInfo() As RaceInfoStruct
+    Private _RaceInfo(0) As RaceInfoStruct
 
     ''' <summary>
     ''' This is a style-name suffix, "On" or "Off", appended to TimeBefore1/TimeBefore2 to make the
