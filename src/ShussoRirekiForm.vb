@@ -143,7 +143,7 @@ Friend Class ShussoRirekiForm
                 & "WHERE SH.torokuBango=@torokuBango" _
                 & " AND (SH.kaisaibi<@kaisaibi OR " _
                 & "(SH.kaisaibi=@kaisaibi AND SH.raceNo<@raceNo)) " _
-                & "AND R.chushiFlg<>'1' " _
+                & "AND IFNULL(R.chushiFlg,'')<>'1' " _
                 & "ORDER BY SH.kaisaibi DESC, SH.raceNo DESC"
 
 
