@@ -454,10 +454,10 @@ Partial Friend Class BoatRaceCardForm
                     c = _COL_MARK_3RT_GOSEI_SHIJIRITSU
                     .Item(r, c) = AppProgramAdmin.BoatRaceInfo.GetJyuniMark(_ShussoHyo(i).ninkiTValueOdds3RTJyuni)
                     .SetCellStyle(r, c, "Mark" & _ShussoHyo(i).ninkiTValueOdds3RTJyuni)
-                    c = _COL_MARK_TENJI_TIME
+                    c = _COL_MARK_TENJI_START
                     .Item(r, c) = AppProgramAdmin.BoatRaceInfo.GetJyuniMark(_ShussoHyo(i).tenjiStartJyuni)
                     .SetCellStyle(r, c, "Mark" & _ShussoHyo(i).tenjiStartJyuni)
-                    c = _COL_MARK_TENJI_START
+                    c = _COL_MARK_TENJI_TIME
                     .Item(r, c) = AppProgramAdmin.BoatRaceInfo.GetJyuniMark(_ShussoHyo(i).tenjiTimeJyuni)
                     .SetCellStyle(r, c, "Mark" & _ShussoHyo(i).tenjiTimeJyuni)
                     c = _COL_MARK_TENJI_SHUKAI_TIME

@@ -831,7 +831,7 @@ Partial Class BoatRaceCardForm
                                 j = j + 1
                             End If
                         Next k
-                    Case _COL_MARK_TENJI_TIME
+                    Case _COL_MARK_TENJI_START
                         For k = pStart To pEnd
                             If j = (pEnd + 1) OrElse (i < middle + 1 AndAlso (pData(i).tenjiStartJyuni < pData(j).tenjiStartJyuni OrElse (pData(i).tenjiStartJyuni = pData(j).tenjiStartJyuni AndAlso pData(i).teiban < pData(j).teiban))) Then
                                 pTmp(k) = pData(i)
@@ -841,7 +841,7 @@ Partial Class BoatRaceCardForm
                                 j = j + 1
                             End If
                         Next k
-                    Case _COL_MARK_TENJI_START
+                    Case _COL_MARK_TENJI_TIME
                         For k = pStart To pEnd
                             If j = (pEnd + 1) OrElse (i < middle + 1 AndAlso (pData(i).tenjiTimeJyuni < pData(j).tenjiTimeJyuni OrElse (pData(i).tenjiTimeJyuni = pData(j).tenjiTimeJyuni AndAlso pData(i).teiban < pData(j).teiban))) Then
                                 pTmp(k) = pData(i)

@@ -194,8 +194,8 @@ Partial Class BoatRaceCardForm
     Dim _COL_MARK_2RT_GOSEI_SHIJIRITSU As Integer = 97
     Dim _COL_MARK_3RT_GOSEI_SHIJIRITSU As Integer = 98
 
-    Dim _COL_MARK_TENJI_TIME As Integer = 99
-    Dim _COL_MARK_TENJI_START As Integer = 100
+    Dim _COL_MARK_TENJI_START As Integer = 99
+    Dim _COL_MARK_TENJI_TIME As Integer = 100
     Dim _COL_MARK_TENJI_SHUKAI_TIME As Integer = 101
     Dim _COL_MARK_TENJI_MAWARIASHI_TIME As Integer = 102
     Dim _COL_MARK_TENJI_CHOKUSEN_TIME As Integer = 103

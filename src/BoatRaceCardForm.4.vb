@@ -728,13 +728,13 @@ Partial Friend Class BoatRaceCardForm
             lC1FlexGridRaceCard.MergedRanges.Add(rng)
             lC1FlexGridRaceCard.SetCellStyle(1, cc, "Title")
 
-            cc = _COL_MARK_TENJI_TIME
+            cc = _COL_MARK_TENJI_START
             lC1FlexGridRaceCard(1, cc) = "展" & vbNewLine & "示" & vbNewLine & "ス"
             rng = lC1FlexGridRaceCard.GetCellRange(1, cc, 2, cc)
             lC1FlexGridRaceCard.MergedRanges.Add(rng)
             lC1FlexGridRaceCard.SetCellStyle(1, cc, "Title")
 
-            cc = _COL_MARK_TENJI_START
+            cc = _COL_MARK_TENJI_TIME
             lC1FlexGridRaceCard(1, cc) = "展" & vbNewLine & "示" & vbNewLine & "Ｔ"
             rng = lC1FlexGridRaceCard.GetCellRange(1, cc, 2, cc)
             lC1FlexGridRaceCard.MergedRanges.Add(rng)
@@ -915,8 +915,8 @@ Partial Friend Class BoatRaceCardForm
                 lC1FlexGridRaceCard.Cols(_COL_MARK_THIS_SERIESE_TOKUTENRITSU).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_2RT_GOSEI_SHIJIRITSU).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_3RT_GOSEI_SHIJIRITSU).Width = 0
-                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_START).Width = 0
+                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_SHUKAI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_MAWARIASHI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_CHOKUSEN_TIME).Width = 0
@@ -1030,8 +1030,8 @@ Partial Friend Class BoatRaceCardForm
                 lC1FlexGridRaceCard.Cols(_COL_MARK_THIS_SERIESE_TOKUTENRITSU).Width = 25
                 lC1FlexGridRaceCard.Cols(_COL_MARK_2RT_GOSEI_SHIJIRITSU).Width = 25
                 lC1FlexGridRaceCard.Cols(_COL_MARK_3RT_GOSEI_SHIJIRITSU).Width = 25
-                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 25
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_START).Width = 25
+                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 25
 
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_SHUKAI_TIME).Width = 25
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_MAWARIASHI_TIME).Width = 25
@@ -1142,8 +1142,8 @@ Partial Friend Class BoatRaceCardForm
                 lC1FlexGridRaceCard.Cols(_COL_MARK_THIS_SERIESE_TOKUTENRITSU).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_2RT_GOSEI_SHIJIRITSU).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_3RT_GOSEI_SHIJIRITSU).Width = 0
-                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_START).Width = 0
+                lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_TIME).Width = 0
 
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_SHUKAI_TIME).Width = 0
                 lC1FlexGridRaceCard.Cols(_COL_MARK_TENJI_MAWARIASHI_TIME).Width = 0
