@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports Xunit
 
-''' <summary>The betting jobs J12, J14–J16 and J31 through the program's forms against the betting stand-in
+''' <summary>The betting jobs (login settings, deposit, settlement, balance, buying) through the program's forms against the betting stand-in
 ''' (data/bet/accounts.txt 20000001–20000005, one account per test; balances compared before/after).</summary>
 Public Class BetJobTests
     Implements IDisposable

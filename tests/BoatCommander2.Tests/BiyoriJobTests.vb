@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>Original exhibition times (周回/周り足/直線) from the kyoteibiyori page stand-in (data/biyori) through Selenium
-''' and the msedgedriver stand-in: J8 (MainForm オリジナル展示一括情報取得) and J24 (race card 最新情報取得 with OriginalTenji on).</summary>
+''' and the msedgedriver stand-in: MainForm オリジナル展示一括情報取得 and race card 最新情報取得 with OriginalTenji on.</summary>
 Public Class BiyoriJobTests
     Implements IDisposable
 
@@ -33,7 +33,7 @@ Public Class BiyoriJobTests
     Private Shared ReadOnly Race0101 As String() = Enumerable.Range(1, 6).Select(Function(n) $"38.1{n}/4.7{n}/7.3{n}").ToArray()
 
     <Fact>
-    Public Sub J8_BulkFetch_StoresEachBoatsTimesForEveryRaceOfTheDay()
+    Public Sub BulkFetch_StoresEachBoatsTimesForEveryRaceOfTheDay()
         LoadTestDay()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -52,7 +52,7 @@ Public Class BiyoriJobTests
     End Function
 
     <Fact>
-    Public Sub J24_Saishin_OriginalTenjiOn_StoresAndShowsPageTimes()
+    Public Sub Saishin_OriginalTenjiOn_StoresAndShowsPageTimes()
         LoadTestDay()
         Dim reg = AppProgramAdmin.RegistryCom
         Dim old = reg.GetCurrentUserRegistry(AppProgramAdmin.REG_ENV_SUBKEY, "OriginalTenji", "0")

@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
-''' <summary>The main window's jobs: race list and its colours (J3), venue filter (J4), settings (J11–J13, J36, J37),
-''' official site and clock (J17, J18), exit (J19), race card from a row (J20).</summary>
+''' <summary>The main window's jobs: race list and its colours, venue filter, settings,
+''' official site and clock, exit, race card from a row.</summary>
 Public Class MainFormJobTests
 
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
@@ -43,7 +43,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J3_RaceList_ByDeadline_WithGradeEntryResultsRefundsClasses()
+    Public Sub RaceList_ByDeadline_WithGradeEntryResultsRefundsClasses()
         LoadDayWithResults()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -64,7 +64,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J3_CancelledRace_ShowsChushiAndCancelColourWhateverTheTime()
+    Public Sub CancelledRace_ShowsChushiAndCancelColourWhateverTheTime()
         LoadDayWithResults()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -100,7 +100,7 @@ Public Class MainFormJobTests
     End Function
 
     <Fact>
-    Public Sub J3_DeadlineColourBands_AtTheirEdges()
+    Public Sub DeadlineColourBands_AtTheirEdges()
         LoadDayWithResults()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -116,7 +116,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J4_VenueTree_FiltersListAndRootShowsAll()
+    Public Sub VenueTree_FiltersListAndRootShowsAll()
         LoadDayWithResults()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -131,7 +131,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J4_VenueWithoutRaces_EmptyListNoError()
+    Public Sub VenueWithoutRaces_EmptyListNoError()
         LoadDayWithResults()
         Using cn = DBManager.GetConnectDB(), cmd As New SQLiteCommand("DELETE FROM RaceInfo WHERE kaisaibi=@d AND kaijyoNo='12'", cn)
             cmd.Parameters.AddWithValue("@d", TEST_DAY)
@@ -147,7 +147,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J11_EnvSettings_SavedToRegistryOnOK()
+    Public Sub EnvSettings_SavedToRegistryOnOK()
         NewDatabase()
         For Each n In {"TimeAlertSound1", "TimeAlertSound2", "OriginalTenji"}
             SetReg(AppProgramAdmin.REG_ENV_SUBKEY, n, "0")
@@ -167,7 +167,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J12_LoginSettings_ThreeProfilesActiveOneMasked_GetLoginInfo()
+    Public Sub LoginSettings_ThreeProfilesActiveOneMasked_GetLoginInfo()
         NewDatabase()
         SetReg(AppProgramAdmin.REG_LOGIN_SUBKEY, "LoginInfo", "1")
         SetReg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Dsp", "1")
@@ -198,7 +198,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J13_OddsAdjustment_SavedPerBetType()
+    Public Sub OddsAdjustment_SavedPerBetType()
         NewDatabase()
         SetReg(AppProgramAdmin.REG_SHIKINHAIBUN_SUBKEY, "Odds6AdjustmentPercentage", "100")
         Using frm As New MainForm(TEST_DAY)
@@ -239,17 +239,17 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J17_OfficialSite_UrlHandedToTheOperatingSystem()
+    Public Sub OfficialSite_UrlHandedToTheOperatingSystem()
         AssertHandedToOS(Function(f) f.ToolStripButtonKeirinJP)
     End Sub
 
     <Fact>
-    Public Sub J18_Clock_DateTimeSettingsHandedToTheOperatingSystem()
+    Public Sub Clock_DateTimeSettingsHandedToTheOperatingSystem()
         AssertHandedToOS(Function(f) f.ToolStripLabelTime)
     End Sub
 
     <Fact>
-    Public Sub J19_Exit_AsksThenEndsTheDrivers()
+    Public Sub Exit_AsksThenEndsTheDrivers()
         NewDatabase()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -278,7 +278,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J20_RaceRowColumn3_OpensCard_ListReloadsWhenItCloses()
+    Public Sub RaceRowColumn3_OpensCard_ListReloadsWhenItCloses()
         LoadDayWithResults()
         Using frm As New MainForm(TEST_DAY)
             frm.Show()
@@ -302,7 +302,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J36_OwnIndexSettings_EditedPointGrid_CardRecomputes()
+    Public Sub OwnIndexSettings_EditedPointGrid_CardRecomputes()
         LoadDayWithResults()
         Const COL_ORIGINAL_SHISU2 As Integer = 105   ' BoatRaceCardForm._COL_ORIGINAL_SHISU2
         SetReg("OriginalIndexNumberSet\Index2", "Teiban1Point", "0")
@@ -324,7 +324,7 @@ Public Class MainFormJobTests
     End Sub
 
     <Fact>
-    Public Sub J37_SeriesScoreRate_CardRecomputes()
+    Public Sub SeriesScoreRate_CardRecomputes()
         LoadDayWithResults()
         Const COL_THIS_SERIESE_TOKUTENRITSU As Integer = 56   ' BoatRaceCardForm._COL_THIS_SERIESE_TOKUTENRITSU
         For i = 1 To 10

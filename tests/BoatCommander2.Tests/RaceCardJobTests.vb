@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
-''' <summary>The race card (BoatRaceCardForm): reading it (J21), sorting the entries (J22), a racer's past starts (J23),
-''' another race (J25), the venue results (J26), the web pages (J27) and the video forms (J28).</summary>
+''' <summary>The race card (BoatRaceCardForm): reading it, sorting the entries, a racer's past starts,
+''' another race, the venue results, the web pages and the video forms.</summary>
 Public Class RaceCardJobTests
 
     ' 最新情報まで取り込んだ開催日（01 桐生 1R：確定・同着・返還・特払、2R：オッズ欠けあり、12 住之江 1R：中止）

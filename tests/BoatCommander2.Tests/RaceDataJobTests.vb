@@ -5,8 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The jobs that rest on the race data, each run from the form that offers it against the race-data stand-in
-''' (data/racedata/20261215): J1's data steps, J5 change the day, J6 一括情報取得, J7 番組表再取得, J9 過去データ取込,
-''' J10 データベース初期化, J24 最新情報取得, J26 結果一覧最新取得; then the retry path and the stored odds/payout rules.
+''' (data/racedata/20261215): the start's data steps, change the day, 一括情報取得, 番組表再取得, 過去データ取込,
+''' データベース初期化, 最新情報取得, 結果一覧最新取得; then the retry path and the stored odds/payout rules.
 ''' </summary>
 Public Class RaceDataJobTests
 
@@ -38,7 +38,7 @@ Public Class RaceDataJobTests
     End Function
 
     <Fact>
-    Public Sub J1_StartDataSteps_StoreTermDataProgrammeAndDeadlines()
+    Public Sub StartDataSteps_StoreTermDataProgrammeAndDeadlines()
         Using New UiContext
             LoadTestDay()
         End Using
@@ -50,7 +50,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J5_ChangeDay_DownloadsTheChosenDayAndListsIt()
+    Public Sub ChangeDay_DownloadsTheChosenDayAndListsIt()
         Using New UiContext
             StubServer.EnsureStarted()
             NewDatabase()
@@ -76,7 +76,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J6_BulkFetch_ListShowsResultsDeadHeatRefundAndCancel()
+    Public Sub BulkFetch_ListShowsResultsDeadHeatRefundAndCancel()
         Using New UiContext
             LoadTestDay()
             Using frm As New MainForm(TEST_DAY)
@@ -93,7 +93,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J7_ReloadProgramme_ReplacesTheStoredDayThenFetches()
+    Public Sub ReloadProgramme_ReplacesTheStoredDayThenFetches()
         Using New UiContext
             LoadTestDay()
             Sql("UPDATE ShussoHyo SET senshuMei='x' WHERE kaisaibi=@p0", TEST_DAY)
@@ -116,7 +116,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J9_ImportPeriod_FetchesEveryDayAndKeepsThePeriod()
+    Public Sub ImportPeriod_FetchesEveryDayAndKeepsThePeriod()
         Dim reg = AppProgramAdmin.RegistryCom
         Dim oldFrom = reg.GetCurrentUserRegistry(AppProgramAdmin.REG_PERIOD_SUBKEY, "From", "")
         Dim oldTo = reg.GetCurrentUserRegistry(AppProgramAdmin.REG_PERIOD_SUBKEY, "To", "")
@@ -149,7 +149,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J10_InitialiseDatabase_EmptiesItAndReloadsTheDay()
+    Public Sub InitialiseDatabase_EmptiesItAndReloadsTheDay()
         Using New UiContext
             LoadTestDay()
             WaitTask(New GetData().GetSaishin(0, TEST_DAY, "01", "01"))
@@ -178,7 +178,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J24_RaceCardRefresh_ShowsOddsPredictionAndPayouts()
+    Public Sub RaceCardRefresh_ShowsOddsPredictionAndPayouts()
         Dim reg = AppProgramAdmin.RegistryCom
         Dim oldTenji = reg.GetCurrentUserRegistry(AppProgramAdmin.REG_ENV_SUBKEY, "OriginalTenji", "0")
         Dim oldKachishiki = reg.GetCurrentUserRegistry(AppProgramAdmin.REG_ODDS_HYO_SUBKEY, "Kachishiki", "6")
@@ -209,7 +209,7 @@ Public Class RaceDataJobTests
     End Sub
 
     <Fact>
-    Public Sub J26_VenueResultsRefresh_FetchesThatVenueOnly()
+    Public Sub VenueResultsRefresh_FetchesThatVenueOnly()
         Using New UiContext
             LoadTestDay()
             Using frm As New KaijyoHaraimodoshiIchiran(TEST_DAY, "01")
