@@ -1,5 +1,5 @@
 ' 以下の２つは Imports されるだけで、中のものは使われていない
-' （KaimeAddForm.7.vb: Imports BoatRaceCom.CommonConst、BoatRaceCardForm.4.vb: Imports BoatRaceCom.Boatrace）
+' （KaimeAddForm.LayoutAndButtons.vb: Imports BoatRaceCom.CommonConst、BoatRaceCardForm.RaceCardGrids.vb: Imports BoatRaceCom.Boatrace）
 
 Public NotInheritable Class CommonConst
     Private Sub New()
