@@ -40,23 +40,23 @@ Friend Class LoginSetForm
             ' ログイン情報１
             Me.TxtBiko1.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko1", "")
             Me.TxtKanyushaNo1.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo1", "")
-            Me.TxtAnshoNo1.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo1", "")
-            Me.TxtNinsyoPassword1.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword1", "")
-            Me.TxtTohyoPassword1.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword1", "")
+            Me.TxtAnshoNo1.Text = GetSecret("AnshoNo1")
+            Me.TxtNinsyoPassword1.Text = GetSecret("NinsyoPassword1")
+            Me.TxtTohyoPassword1.Text = GetSecret("TohyoPassword1")
 
             ' ログイン情報２
             Me.TxtBiko2.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko2", "")
             Me.TxtKanyushaNo2.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo2", "")
-            Me.TxtAnshoNo2.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo2", "")
-            Me.TxtNinsyoPassword2.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword2", "")
-            Me.TxtTohyoPassword2.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword2", "")
+            Me.TxtAnshoNo2.Text = GetSecret("AnshoNo2")
+            Me.TxtNinsyoPassword2.Text = GetSecret("NinsyoPassword2")
+            Me.TxtTohyoPassword2.Text = GetSecret("TohyoPassword2")
 
             ' ログイン情報３
             Me.TxtBiko3.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko3", "")
             Me.TxtKanyushaNo3.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo3", "")
-            Me.TxtAnshoNo3.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo3", "")
-            Me.TxtNinsyoPassword3.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword3", "")
-            Me.TxtTohyoPassword3.Text = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword3", "")
+            Me.TxtAnshoNo3.Text = GetSecret("AnshoNo3")
+            Me.TxtNinsyoPassword3.Text = GetSecret("NinsyoPassword3")
+            Me.TxtTohyoPassword3.Text = GetSecret("TohyoPassword3")
 
         Catch ex As Exception
             ExceptionProcess(ex)
@@ -88,23 +88,23 @@ Friend Class LoginSetForm
             ' ログイン情報１
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko1", Trim(Me.TxtBiko1.Text))
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo1", Trim(Me.TxtKanyushaNo1.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo1", Trim(Me.TxtAnshoNo1.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword1", Trim(Me.TxtNinsyoPassword1.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword1", Trim(Me.TxtTohyoPassword1.Text))
+            SaveSecret("AnshoNo1", Trim(Me.TxtAnshoNo1.Text))
+            SaveSecret("NinsyoPassword1", Trim(Me.TxtNinsyoPassword1.Text))
+            SaveSecret("TohyoPassword1", Trim(Me.TxtTohyoPassword1.Text))
 
             ' ログイン情報２
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko2", Trim(Me.TxtBiko2.Text))
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo2", Trim(Me.TxtKanyushaNo2.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo2", Trim(Me.TxtAnshoNo2.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword2", Trim(Me.TxtNinsyoPassword2.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword2", Trim(Me.TxtTohyoPassword2.Text))
+            SaveSecret("AnshoNo2", Trim(Me.TxtAnshoNo2.Text))
+            SaveSecret("NinsyoPassword2", Trim(Me.TxtNinsyoPassword2.Text))
+            SaveSecret("TohyoPassword2", Trim(Me.TxtTohyoPassword2.Text))
 
             ' ログイン情報３
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "Biko3", Trim(Me.TxtBiko3.Text))
             RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo3", Trim(Me.TxtKanyushaNo3.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo3", Trim(Me.TxtAnshoNo3.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword3", Trim(Me.TxtNinsyoPassword3.Text))
-            RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword3", Trim(Me.TxtTohyoPassword3.Text))
+            SaveSecret("AnshoNo3", Trim(Me.TxtAnshoNo3.Text))
+            SaveSecret("NinsyoPassword3", Trim(Me.TxtNinsyoPassword3.Text))
+            SaveSecret("TohyoPassword3", Trim(Me.TxtTohyoPassword3.Text))
 
             Me.Close()
 
@@ -135,13 +135,13 @@ Friend Class LoginSetForm
             li.kn = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "KanyushaNo" & li_select, String.Empty)
 
             ' 暗証番号
-            li.an = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "AnshoNo" & li_select, String.Empty)
+            li.an = GetSecret("AnshoNo" & li_select)
 
             ' 認証用パスワード
-            li.np = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "NinsyoPassword" & li_select, String.Empty)
+            li.np = GetSecret("NinsyoPassword" & li_select)
 
             ' 投票用パスワード
-            li.tp = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, "TohyoPassword" & li_select, String.Empty)
+            li.tp = GetSecret("TohyoPassword" & li_select)
 
         Catch ex As Exception
             ExceptionProcess(ex)
@@ -149,6 +149,25 @@ Friend Class LoginSetForm
             GetLoginInfo = li
         End Try
 
+    End Function
+
+    ' 暗証番号・パスワードを保存（現在のユーザーの DPAPI で暗号化し Base64 で保存）
+    Private Shared Sub SaveSecret(ByVal pName As String, ByVal pValue As String)
+        RegistryCom.SaveCurrentUserRegistry(REG_LOGIN_SUBKEY, pName, Convert.ToBase64String(
+            ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(pValue), Nothing, DataProtectionScope.CurrentUser)))
+    End Sub
+
+    ' 暗証番号・パスワードを取得（暗号化前に平文で保存された値はそのまま返す）
+    Private Shared Function GetSecret(ByVal pName As String) As String
+        Dim value = RegistryCom.GetCurrentUserRegistry(REG_LOGIN_SUBKEY, pName, String.Empty)
+        Try
+            Return System.Text.Encoding.UTF8.GetString(
+                ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As CryptographicException
+            Return value
+        Catch ex As FormatException
+            Return value
+        End Try
     End Function
 
     ' ログイン情報１選択

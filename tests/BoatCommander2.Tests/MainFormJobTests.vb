@@ -188,6 +188,8 @@ Public Class MainFormJobTests
                                       End Sub, Sub() frm.ToolStripButtonLoginSet.PerformClick()))
         End Using
         Assert.Equal({"2", "2", "予備"}, {Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "LoginInfo"), Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Dsp"), Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "Biko2")})
+        ' 暗証番号とパスワードは平文では保存されない
+        Assert.Equal({False, False, False}, {Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "AnshoNo2") = "4321", Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "NinsyoPassword2") = "ninsyo02", Reg(AppProgramAdmin.REG_LOGIN_SUBKEY, "TohyoPassword2") = "tohyo02"})
         ' 入金・精算・投票が使う既定インスタンスの GetLoginInfo は使用中のプロファイル２を返す
         Using d As New LoginSetForm
             Dim li = d.GetLoginInfo()
